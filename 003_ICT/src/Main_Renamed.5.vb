@@ -362,6 +362,8 @@ Partial Friend Class Main_Renamed
         PrintLine(1, "Total Number of Random Responses:", Chr(9), CStr(Random_Count))
 
         FileClose(1)
+        ' Kept for the Results window, which shows this run's summary.
+        Filename_Name = File_Name
         MsgBox("Results saved to " & File_Name)
     End Sub
 

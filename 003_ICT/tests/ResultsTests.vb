@@ -1,0 +1,23 @@
+Imports Xunit
+
+Public Class ResultsTests
+
+    <Fact>
+    Public Sub ResultsShowsTheSummaryOfTheRunJustSaved()
+        Using d As New Driver()
+            d.Form.TextBox1.Text = "AB"
+            d.Form.TextBox2.Text = "12/15/2026"
+            d.Form.Go_Stop.PerformClick()
+            d.Form.Go_Stop.PerformClick()
+            d.Form.ResultButton.PerformClick()
+
+            Dim shown = Application.OpenForms.OfType(Of ICT.Results)().Single()
+            Assert.Equal("Results", shown.Text)
+            Dim summary = IO.File.ReadAllLines(d.Saved("AB_12152026_Practice.ret"))
+            Assert.Equal(summary, shown.Summary.Lines)
+            Assert.StartsWith("Total Number of Lures:", summary(2))
+            Assert.StartsWith("Total Number of Random Responses:", summary(12))
+        End Using
+    End Sub
+
+End Class
