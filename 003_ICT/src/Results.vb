@@ -31,6 +31,7 @@ Partial Friend Class Results
 		Me.Summary.ReadOnly = True
 		Me.Summary.ScrollBars = System.Windows.Forms.ScrollBars.Both
 		Me.Summary.TabIndex = 0
+		Me.Summary.WordWrap = False
 		'
 		'Results
 		'
