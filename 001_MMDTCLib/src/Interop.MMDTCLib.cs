@@ -71,6 +71,13 @@ namespace MMDTCLib {
         void SetFocus();
     }
 
+    [Guid("27F94301-1CB6-11D1-9A1C-006097C9B344")]
+    [CoClass(typeof(HostTridentClass))]
+    [ComImport]
+    public interface HostTrident : IHostTrident
+    {
+    }
+
     [InterfaceType((short)1)]
     [Guid("138520D0-4EF0-11D1-8C44-00A0C959BC0A")]
     [ComImport]
@@ -82,6 +89,46 @@ namespace MMDTCLib {
         void UpdateSequenceSet(IntPtr pssSetToUpdateFrom);
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         int IsBroken();
+    }
+
+    // The interface IDs of IPageTransitions and ITimeLines are not in the files; the empty GUIDs
+    // below stand in for them, so no real control answers a cast to either interface.
+    [Guid("00000000-0000-0000-0000-000000000000")]
+    [ComImport]
+    public interface IPageTransitions
+    {
+        [DispId(1)]
+        short PageTransitionEnter { get; set; }
+        [DispId(2)]
+        short PageTransitionExit { get; set; }
+        [DispId(3)]
+        double PageTransDurationEnter { get; set; }
+        [DispId(4)]
+        double PageTransDurationExit { get; set; }
+        [DispId(5)]
+        int PageTransBlendEnter { get; set; }
+        [DispId(6)]
+        int PageTransBlendExit { get; set; }
+        [DispId(7)]
+        short SiteTransitionEnter { get; set; }
+        [DispId(8)]
+        short SiteTransitionExit { get; set; }
+        [DispId(9)]
+        double SiteTransDurationEnter { get; set; }
+        [DispId(10)]
+        double SiteTransDurationExit { get; set; }
+        [DispId(11)]
+        int SiteTransBlendEnter { get; set; }
+        [DispId(12)]
+        int SiteTransBlendExit { get; set; }
+        [DispId(13)]
+        int IsBroken { get; }
+    }
+
+    [Guid("00000000-0000-0000-0000-000000000000")]
+    [ComImport]
+    public interface ITimeLines
+    {
     }
 
     [Guid("4CBBC677-507F-11D0-B98B-259A932B5211")]
@@ -97,6 +144,15 @@ namespace MMDTCLib {
 
     [ComVisible(false)]
     public delegate void _TransEvents_ClickInEventHandler([In] int x, [In] int y);
+
+    [ComEventInterface(typeof(_TransEvents), typeof(_TransEvents_EventProvider))]
+    [TypeLibType((short)16)]
+    [ComVisible(false)]
+    public interface _TransEvents_Event
+    {
+        void add_ClickIn(_TransEvents_ClickInEventHandler handler);
+        void remove_ClickIn(_TransEvents_ClickInEventHandler handler);
+    }
 
     [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ClassInterface((short)0)]
@@ -263,6 +319,38 @@ namespace MMDTCLib {
         {
             ReleaseConnections();
             GC.SuppressFinalize(this);
+        }
+
+        ~_TransEvents_EventProvider()
+        {
+            ReleaseConnections();
+        }
+
+        /// <summary>
+        /// Unadvises every sink still connected and releases the connection point, as remove_ClickIn
+        /// does for the last one. Errors are dropped: this also runs on the finalizer thread, where
+        /// an exception would end the process.
+        /// </summary>
+        private void ReleaseConnections()
+        {
+            Monitor.Enter((object)this);
+            try
+            {
+                if (m_ConnectionPoint == null)
+                    return;
+                foreach (_TransEvents_SinkHelper eventSinkHelper in m_aEventSinkHelpers)
+                    m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
+                Marshal.ReleaseComObject((object)m_ConnectionPoint);
+            }
+            catch (Exception)
+            {
+            }
+            finally
+            {
+                m_ConnectionPoint = (IConnectionPoint)null;
+                m_aEventSinkHelpers = (System.Collections.ArrayList)null;
+                Monitor.Exit((object)this);
+            }
         }
     }
 }
