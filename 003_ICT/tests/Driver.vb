@@ -25,6 +25,29 @@ Friend Class Driver
         Return IO.Path.Combine(Desktop, "ICT", Name)
     End Function
 
+    ''' <summary>Checks only the given blocks, types initials AB and a date, and presses Go.</summary>
+    Public Sub Go(ByVal ParamArray Blocks() As CheckBox)
+        For Each block In {Form.Practice, Form.Run1, Form.Run2, Form.Run3, Form.Run4, Form.Run5, Form.Run6}
+            block.Checked = Blocks.Contains(block)
+        Next
+        Form.TextBox1.Text = "AB"
+        Form.TextBox2.Text = "12/15/2026"
+        Form.Go_Stop.PerformClick()
+    End Sub
+
+    ''' <summary>Presses Space on each of the given rows, in order, ticking on to each.</summary>
+    Public Sub RespondAt(ByVal ParamArray Rows() As Integer)
+        For Each row In Rows
+            Tick(row - ICT.Module1.Stimuli_Index)
+            Form.Space_Renamed.PerformClick()
+        Next
+    End Sub
+
+    ''' <summary>The value on the line of a saved file in the ICT folder that starts with Label.</summary>
+    Public Function Score(ByVal Name As String, ByVal Label As String) As String
+        Return IO.File.ReadAllLines(Saved(Name)).Single(Function(l) l.StartsWith(Label)).Split(ControlChars.Tab).Last().Trim()
+    End Function
+
     ''' <summary>Ticks the 500 ms timer as its interval would, without the wait.</summary>
     Public Sub Tick(Optional ByVal Times As Integer = 1)
         For i = 1 To Times

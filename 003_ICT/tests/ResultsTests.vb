@@ -5,9 +5,7 @@ Public Class ResultsTests
     <Fact>
     Public Sub ResultsShowsTheSummaryOfTheRunJustSaved()
         Using d As New Driver()
-            d.Form.TextBox1.Text = "AB"
-            d.Form.TextBox2.Text = "12/15/2026"
-            d.Form.Go_Stop.PerformClick()
+            d.Go(d.Form.Practice)
             d.Form.Go_Stop.PerformClick()
             d.Form.ResultButton.PerformClick()
 
