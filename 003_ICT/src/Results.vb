@@ -49,9 +49,11 @@ Partial Friend Class Results
 	End Sub
 #End Region
 
-	Private Sub Results_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+	Public Shadows Sub Show()
 		' Filename_Name holds the .ret file that Present wrote last, with any _1, _2 suffix it added.
 		Summary.Lines = IO.File.ReadAllLines(My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & Filename_Name)
+		MyBase.Show()
+		Activate()
 	End Sub
 
 End Class
