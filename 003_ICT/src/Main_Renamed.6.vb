@@ -46,8 +46,8 @@ Partial Friend Class Main_Renamed
     Private Sub Timer_500ms_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer_500ms.Tick
         'Timer increments through list of stimuli until it reaches the last, then stops the timer and resets things for the next run
 
-        Dim foo As New Font("Arial", 100, FontStyle.Regular) ' These fonts are for the go-nogo task only
-        Dim bar As New Font("Arial", 25, FontStyle.Regular)
+        Static foo As New Font("Arial", 100, FontStyle.Regular) ' These fonts are for the go-nogo task only; Static makes each once per window, not at every tick
+        Static bar As New Font("Arial", 25, FontStyle.Regular)
 
         ' UBound reads the first dimension, so the tick after the last row is shown ends the run,
         ' and that last stimulus stays on screen for one full interval.
