@@ -6,18 +6,18 @@ Partial Friend Class Main_Renamed
         Dim Digits As String
 
         Digits = ""
-        For i = 1 To Len(TextBox2.Text)
+        For i = 1 To Len(Date_Box.Text)
             ' Character codes 48 to 57 are the digits 0 to 9. Anything else in the date box is
             ' dropped, so "a1-b2" becomes "12".
-            If Asc(Mid(TextBox2.Text, i, 1)) >= 48 And Asc(Mid(TextBox2.Text, i, 1)) <= 57 Then
-                Digits = Digits & Mid(TextBox2.Text, i, 1)
+            If Asc(Mid(Date_Box.Text, i, 1)) >= 48 And Asc(Mid(Date_Box.Text, i, 1)) <= 57 Then
+                Digits = Digits & Mid(Date_Box.Text, i, 1)
             End If
         Next i
-        TextBox2.Text = Digits
+        Date_Box.Text = Digits
 
         ' This check runs after the date has been stripped, so a date made only of separators
         ' counts as empty.
-        If TextBox1.Text = "" Or TextBox2.Text = "" Then
+        If Initials_Box.Text = "" Or Date_Box.Text = "" Then
             MsgBox("Error.  Enter Subject Initials and Date.")
         ElseIf Go_Stop.Text = "Go" Then
 
@@ -249,20 +249,20 @@ Partial Friend Class Main_Renamed
         Dim File_Exists As Integer
 
         ' The date part contains digits only, because Go_Stop_Click stripped the other characters.
-        File_Name = TextBox1.Text & "_" & TextBox2.Text & "_" & Run_Name & ".sav" 'Filename Code
+        File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & ".sav" 'Filename Code
         File_Exists = 1 'Filename Counter
 
         ' The first retry appends _1, then _2 and onward. The message names the file about to be
         ' tried.
         While My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name) 'Will not overwrite current file
-            MsgBox("Error.  File " & File_Name & " already exists.  " & "Trying " & TextBox1.Text & "_" & TextBox2.Text & "_" & Run_Name & "_" & File_Exists & ".sav")
-            File_Name = TextBox1.Text & "_" & TextBox2.Text & "_" & Run_Name & "_" & File_Exists & ".sav" 'Increment Filename counter
+            MsgBox("Error.  File " & File_Name & " already exists.  " & "Trying " & Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Exists & ".sav")
+            File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Exists & ".sav" 'Increment Filename counter
             File_Exists = File_Exists + 1
         End While
 
         ' File number 1 is closed before the summary file reopens it under the same number.
         FileOpen(1, My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name, OpenMode.Output) 'Create Save File
-        PrintLine(1, "Subject: ", TextBox1.Text, Chr(9), "Date: ", TextBox2.Text, Chr(9), Run_Name)
+        PrintLine(1, "Subject: ", Initials_Box.Text, Chr(9), "Date: ", Date_Box.Text, Chr(9), Run_Name)
         PrintLine(1, (""))
         ' The column order here fixes the meaning of Stimuli_Total: 0 is the stimulus text, 1 the
         ' target flag, 2 the lure flag and 3 the subject response.
@@ -333,17 +333,17 @@ Partial Friend Class Main_Renamed
         Next Index
 
         'Save Results
-        File_Name = TextBox1.Text & "_" & TextBox2.Text & "_" & Run_Name & ".ret" 'Filename Code
+        File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & ".ret" 'Filename Code
         File_Exists = 1 'Filename Counter
 
         While My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name) 'Will not overwrite current file
-            MsgBox("Error.  File " & File_Name & " already exists.  " & "Trying " & TextBox1.Text & "_" & TextBox2.Text & "_" & Run_Name & "_" & File_Exists & ".ret")
-            File_Name = TextBox1.Text & "_" & TextBox2.Text & "_" & Run_Name & "_" & File_Exists & ".ret" 'Increment Filename counter
+            MsgBox("Error.  File " & File_Name & " already exists.  " & "Trying " & Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Exists & ".ret")
+            File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Exists & ".ret" 'Increment Filename counter
             File_Exists = File_Exists + 1
         End While
 
         FileOpen(1, My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name, OpenMode.Output) 'Create Save File
-        PrintLine(1, "Subject: ", TextBox1.Text, Chr(9), "Date: ", TextBox2.Text, Chr(9), Run_Name)
+        PrintLine(1, "Subject: ", Initials_Box.Text, Chr(9), "Date: ", Date_Box.Text, Chr(9), Run_Name)
         PrintLine(1, (""))
         PrintLine(1, "Total Number of Lures:", Chr(9), CStr(Legal_Lure_Count))
         PrintLine(1, "Number of Incorrect Lure Responses:", Chr(9), CStr(Incorrect_Lure_Count))

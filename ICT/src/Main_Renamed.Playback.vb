@@ -3,7 +3,7 @@ Imports VB = Microsoft.VisualBasic
 Partial Friend Class Main_Renamed
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub License_Info_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles License_Info.Click
         MsgBox("This work is licensed under the Creative Commons Attribution-Noncommercial-No Derivative Works 3.0 United States License. To view a copy of this license, visit http://creativecommons.org/licenses/by-nc-nd/3.0/us/ or send a letter to Creative Commons, 171 Second Street, Suite 300, San Francisco, California, 94105, USA." + vbCr + vbCr + vbCr + "The creative commons license means that this version can be:" + vbCr + vbCr + "a.  Used as many times as is needed on a non-commercial basis only." + vbCr + vbCr + "b.  The source has to be attributed:" + vbCr + "Doe J, Roe R, Moe K, Poe L, Coe M, Foe N, Hoe P, Joe Q, Loe S, Zoe T.  Inhibitory control test for the diagnosis of minimal hepatic encephalopathy.  Gastroenterology.  2008 Nov;135(5):1591-1600.e1." + vbCr + vbCr + "c.  There cannot be any derivatives made from this." + vbCr + vbCr + "Please send questions about the Inhibitory Control Task to support@lab.example")
     End Sub
 
@@ -13,19 +13,19 @@ Partial Friend Class Main_Renamed
         'Save data to file
 
         ' Set Save Options 
-        CommonDialog1Save.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.Desktop
-        CommonDialog1Save.DefaultExt = "sav"
-        CommonDialog1Save.Filter = "ICT save files (*.sav)|*.sav"
+        Save_Dialog.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.Desktop
+        Save_Dialog.DefaultExt = "sav"
+        Save_Dialog.Filter = "ICT save files (*.sav)|*.sav"
         ' Cleared so that cancelling the dialog leaves the name empty and the check below skips
         ' writing.
-        CommonDialog1Save.FileName = ""
+        Save_Dialog.FileName = ""
         'Show Save File Dialog
-        CommonDialog1Save.ShowDialog()
+        Save_Dialog.ShowDialog()
 
-        If CommonDialog1Save.FileName <> "" Then
+        If Save_Dialog.FileName <> "" Then
             ' Output mode replaces any existing file of that name.
-            FileOpen(1, CommonDialog1Save.FileName, OpenMode.Output)
-            PrintLine(1, "Subject: ", TextBox1.Text, Chr(9), "Date: ", TextBox2.Text)
+            FileOpen(1, Save_Dialog.FileName, OpenMode.Output)
+            PrintLine(1, "Subject: ", Initials_Box.Text, Chr(9), "Date: ", Date_Box.Text)
             PrintLine(1, "")
             PrintLine(1, "Stimulus", vbTab, "Targets", vbTab, "Lures", vbTab, "Subject_Response")
             ' Columns 0 to 3 are written in the order of the header: stimulus, targets, lures,
@@ -46,8 +46,8 @@ Partial Friend Class Main_Renamed
     Private Sub Timer_500ms_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer_500ms.Tick
         'Timer increments through list of stimuli until it reaches the last, then stops the timer and resets things for the next run
 
-        Static foo As New Font("Arial", 100, FontStyle.Regular) ' These fonts are for the go-nogo task only; Static makes each once per window, not at every tick
-        Static bar As New Font("Arial", 25, FontStyle.Regular)
+        Static Letter_Font As New Font("Arial", 100, FontStyle.Regular) ' These fonts are for the go-nogo task only; Static makes each once per window, not at every tick
+        Static Instruction_Font As New Font("Arial", 25, FontStyle.Regular)
 
         ' UBound reads the first dimension, so the tick after the last row is shown ends the run,
         ' and that last stimulus stays on screen for one full interval.
@@ -55,7 +55,7 @@ Partial Friend Class Main_Renamed
             Stimuli_Index = Stimuli_Index + 1
             ' Only these two exact strings are drawn at 25 point and every other stimulus at 100
             ' point. Any change in their wording makes them show at the large size.
-            If Stimuli_Total(Stimuli_Index, 0) = "Every X and Y" Or Stimuli_Total(Stimuli_Index, 0) = "Alternating X and Y" Then Display_Stim.Font = bar Else Display_Stim.Font = foo
+            If Stimuli_Total(Stimuli_Index, 0) = "Every X and Y" Or Stimuli_Total(Stimuli_Index, 0) = "Alternating X and Y" Then Display_Stim.Font = Instruction_Font Else Display_Stim.Font = Letter_Font
             Display_Stim.Text = Stimuli_Total(Stimuli_Index, 0)
         Else
             ' The timer is stopped before the controls are reset so no further tick can advance
@@ -148,12 +148,12 @@ Partial Friend Class Main_Renamed
                 Dim filename1 As String, filename2 As String, filename3 As String, filename4 As String, filename5 As String, filename6 As String
                 ' These names must match the files the six runs were saved under in the ICT folder
                 ' on the desktop. They are built from the subject and date text exactly as typed.
-                filename1 = TextBox1.Text + "_" + TextBox2.Text + "_Run1.ret"
-                filename2 = TextBox1.Text + "_" + TextBox2.Text + "_Run2.ret"
-                filename3 = TextBox1.Text + "_" + TextBox2.Text + "_Run3.ret"
-                filename4 = TextBox1.Text + "_" + TextBox2.Text + "_Run4.ret"
-                filename5 = TextBox1.Text + "_" + TextBox2.Text + "_Run5.ret"
-                filename6 = TextBox1.Text + "_" + TextBox2.Text + "_Run6.ret"
+                filename1 = Initials_Box.Text + "_" + Date_Box.Text + "_Run1.ret"
+                filename2 = Initials_Box.Text + "_" + Date_Box.Text + "_Run2.ret"
+                filename3 = Initials_Box.Text + "_" + Date_Box.Text + "_Run3.ret"
+                filename4 = Initials_Box.Text + "_" + Date_Box.Text + "_Run4.ret"
+                filename5 = Initials_Box.Text + "_" + Date_Box.Text + "_Run5.ret"
+                filename6 = Initials_Box.Text + "_" + Date_Box.Text + "_Run6.ret"
                 MsgBox("Combining results from " + filename1 + ", " + filename2 + ", " + filename3 + ", " + filename4 + ", " + filename5 + ", " + filename6)
 
                 'Initialize combined results variables
@@ -206,21 +206,21 @@ Partial Friend Class Main_Renamed
                 'Output combined results
                 Dim i As Integer
                 Dim comb_name As String
-                comb_name = TextBox1.Text + "_" + TextBox2.Text + ".jas"
+                comb_name = Initials_Box.Text + "_" + Date_Box.Text + ".jas"
                 i = 1
                 ' The base name is tried first, then _1, _2 and so on. For example, if S1_D1.jas
                 ' exists, S1_D1_1.jas is tried next. The message names the candidate before i is
                 ' incremented, so it matches the name actually tried.
                 Do While My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + comb_name) 'Check to see if the combined results file already exists.  If it does, increment the file name until an unused name is found
-                    MsgBox("Error.  File " + comb_name + " already exists.  Trying " + TextBox1.Text + "_" + TextBox2.Text + "_" + CStr(i) + ".jas") ' Create message indicating file exists, and new file name to try
-                    comb_name = TextBox1.Text + "_" + TextBox2.Text + "_" + CStr(i) + ".jas"
+                    MsgBox("Error.  File " + comb_name + " already exists.  Trying " + Initials_Box.Text + "_" + Date_Box.Text + "_" + CStr(i) + ".jas") ' Create message indicating file exists, and new file name to try
+                    comb_name = Initials_Box.Text + "_" + Date_Box.Text + "_" + CStr(i) + ".jas"
                     i = i + 1
                 Loop
                 ' File number 1 is also used by the save button, so it must be closed before
                 ' either one opens it again. The ICT folder must already exist for this open to
                 ' succeed.
                 FileOpen(1, My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + comb_name, OpenMode.Output)
-                PrintLine(1, "Subject: ", TextBox1.Text, Chr(9), "Date: ", TextBox2.Text, Chr(9), "Combined Results")
+                PrintLine(1, "Subject: ", Initials_Box.Text, Chr(9), "Date: ", Date_Box.Text, Chr(9), "Combined Results")
                 PrintLine(1, "")
                 PrintLine(1, "Total Number of Lures:", vbTab, CStr(total_lures))
                 PrintLine(1, "Number of Incorrect Lure Responses:", vbTab, CStr(total_lure_responses))

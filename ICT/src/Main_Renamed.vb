@@ -21,7 +21,7 @@ Partial Friend Class Main_Renamed
 	Private components As System.ComponentModel.IContainer
 	Public ToolTip1 As System.Windows.Forms.ToolTip
 	Public WithEvents ResultButton As System.Windows.Forms.Button
-	Public CommonDialog1Save As System.Windows.Forms.SaveFileDialog
+	Public Save_Dialog As System.Windows.Forms.SaveFileDialog
 	Public WithEvents Save As System.Windows.Forms.Button
 	Public WithEvents Space_Renamed As System.Windows.Forms.Button
 	''' <summary>
@@ -40,7 +40,7 @@ Partial Friend Class Main_Renamed
 		Me.components = New System.ComponentModel.Container
 		Me.ToolTip1 = New System.Windows.Forms.ToolTip(components)
 		Me.ResultButton = New System.Windows.Forms.Button
-		Me.CommonDialog1Save = New System.Windows.Forms.SaveFileDialog
+		Me.Save_Dialog = New System.Windows.Forms.SaveFileDialog
 		Me.Save = New System.Windows.Forms.Button
 		Me.Space_Renamed = New System.Windows.Forms.Button
 		Me.Timer_500ms = New System.Windows.Forms.Timer(components)
@@ -56,11 +56,11 @@ Partial Friend Class Main_Renamed
 		Me.Run5 = New System.Windows.Forms.CheckBox
 		Me.Run6 = New System.Windows.Forms.CheckBox
 		Me.Runs = New System.Windows.Forms.GroupBox
-		Me.Label1 = New System.Windows.Forms.Label
-		Me.Label2 = New System.Windows.Forms.Label
-		Me.TextBox1 = New System.Windows.Forms.TextBox
-		Me.TextBox2 = New System.Windows.Forms.TextBox
-		Me.Button1 = New System.Windows.Forms.Button
+		Me.Initials_Label = New System.Windows.Forms.Label
+		Me.Date_Label = New System.Windows.Forms.Label
+		Me.Initials_Box = New System.Windows.Forms.TextBox
+		Me.Date_Box = New System.Windows.Forms.TextBox
+		Me.License_Info = New System.Windows.Forms.Button
 		CType(Me.Run, System.ComponentModel.ISupportInitialize).BeginInit()
 		Me.Runs.SuspendLayout()
 		Me.SuspendLayout()
@@ -277,50 +277,50 @@ Partial Friend Class Main_Renamed
 		Me.Runs.TabStop = False
 		Me.Runs.Text = "Runs"
 		'
-		'Label1
+		'Initials_Label
 		'
-		Me.Label1.Anchor = System.Windows.Forms.AnchorStyles.None
-		Me.Label1.AutoSize = True
-		Me.Label1.Location = New System.Drawing.Point(101, 57)
-		Me.Label1.Name = "Label1"
-		Me.Label1.Size = New System.Drawing.Size(78, 14)
-		Me.Label1.TabIndex = 13
-		Me.Label1.Text = "Subject Initials:"
+		Me.Initials_Label.Anchor = System.Windows.Forms.AnchorStyles.None
+		Me.Initials_Label.AutoSize = True
+		Me.Initials_Label.Location = New System.Drawing.Point(101, 57)
+		Me.Initials_Label.Name = "Initials_Label"
+		Me.Initials_Label.Size = New System.Drawing.Size(78, 14)
+		Me.Initials_Label.TabIndex = 13
+		Me.Initials_Label.Text = "Subject Initials:"
 		'
-		'Label2
+		'Date_Label
 		'
-		Me.Label2.Anchor = System.Windows.Forms.AnchorStyles.None
-		Me.Label2.AutoSize = True
-		Me.Label2.Location = New System.Drawing.Point(339, 57)
-		Me.Label2.Name = "Label2"
-		Me.Label2.Size = New System.Drawing.Size(32, 14)
-		Me.Label2.TabIndex = 14
-		Me.Label2.Text = "Date:"
+		Me.Date_Label.Anchor = System.Windows.Forms.AnchorStyles.None
+		Me.Date_Label.AutoSize = True
+		Me.Date_Label.Location = New System.Drawing.Point(339, 57)
+		Me.Date_Label.Name = "Date_Label"
+		Me.Date_Label.Size = New System.Drawing.Size(32, 14)
+		Me.Date_Label.TabIndex = 14
+		Me.Date_Label.Text = "Date:"
 		'
-		'TextBox1
+		'Initials_Box
 		'
-		Me.TextBox1.Anchor = System.Windows.Forms.AnchorStyles.None
-		Me.TextBox1.Location = New System.Drawing.Point(185, 51)
-		Me.TextBox1.Name = "TextBox1"
-		Me.TextBox1.Size = New System.Drawing.Size(120, 20)
-		Me.TextBox1.TabIndex = 15
+		Me.Initials_Box.Anchor = System.Windows.Forms.AnchorStyles.None
+		Me.Initials_Box.Location = New System.Drawing.Point(185, 51)
+		Me.Initials_Box.Name = "Initials_Box"
+		Me.Initials_Box.Size = New System.Drawing.Size(120, 20)
+		Me.Initials_Box.TabIndex = 15
 		'
-		'TextBox2
+		'Date_Box
 		'
-		Me.TextBox2.Anchor = System.Windows.Forms.AnchorStyles.None
-		Me.TextBox2.Location = New System.Drawing.Point(377, 51)
-		Me.TextBox2.Name = "TextBox2"
-		Me.TextBox2.Size = New System.Drawing.Size(120, 20)
-		Me.TextBox2.TabIndex = 16
+		Me.Date_Box.Anchor = System.Windows.Forms.AnchorStyles.None
+		Me.Date_Box.Location = New System.Drawing.Point(377, 51)
+		Me.Date_Box.Name = "Date_Box"
+		Me.Date_Box.Size = New System.Drawing.Size(120, 20)
+		Me.Date_Box.TabIndex = 16
 		'
-		'Button1
+		'License_Info
 		'
-		Me.Button1.Location = New System.Drawing.Point(12, 337)
-		Me.Button1.Name = "Button1"
-		Me.Button1.Size = New System.Drawing.Size(75, 23)
-		Me.Button1.TabIndex = 17
-		Me.Button1.Text = "License Info"
-		Me.Button1.UseVisualStyleBackColor = True
+		Me.License_Info.Location = New System.Drawing.Point(12, 337)
+		Me.License_Info.Name = "License_Info"
+		Me.License_Info.Size = New System.Drawing.Size(75, 23)
+		Me.License_Info.TabIndex = 17
+		Me.License_Info.Text = "License Info"
+		Me.License_Info.UseVisualStyleBackColor = True
 		'
 		'Main_Renamed
 		'
@@ -329,11 +329,11 @@ Partial Friend Class Main_Renamed
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center
 		Me.ClientSize = New System.Drawing.Size(519, 372)
-		Me.Controls.Add(Me.Button1)
-		Me.Controls.Add(Me.TextBox2)
-		Me.Controls.Add(Me.TextBox1)
-		Me.Controls.Add(Me.Label2)
-		Me.Controls.Add(Me.Label1)
+		Me.Controls.Add(Me.License_Info)
+		Me.Controls.Add(Me.Date_Box)
+		Me.Controls.Add(Me.Initials_Box)
+		Me.Controls.Add(Me.Date_Label)
+		Me.Controls.Add(Me.Initials_Label)
 		Me.Controls.Add(Me.ResultButton)
 		Me.Controls.Add(Me.Save)
 		Me.Controls.Add(Me.Space_Renamed)
@@ -363,11 +363,11 @@ Partial Friend Class Main_Renamed
 	Public WithEvents Run5 As System.Windows.Forms.CheckBox
 	Public WithEvents Run6 As System.Windows.Forms.CheckBox
 	Public WithEvents Runs As System.Windows.Forms.GroupBox
-	Friend WithEvents Label1 As System.Windows.Forms.Label
-	Friend WithEvents Label2 As System.Windows.Forms.Label
-	Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
-	Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
-	Friend WithEvents Button1 As System.Windows.Forms.Button
+	Friend WithEvents Initials_Label As System.Windows.Forms.Label
+	Friend WithEvents Date_Label As System.Windows.Forms.Label
+	Friend WithEvents Initials_Box As System.Windows.Forms.TextBox
+	Friend WithEvents Date_Box As System.Windows.Forms.TextBox
+	Friend WithEvents License_Info As System.Windows.Forms.Button
 #End Region 
 
 	Private Sub Main_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load

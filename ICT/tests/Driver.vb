@@ -30,15 +30,15 @@ Friend Class Driver
         For Each block In {Form.Practice, Form.Run1, Form.Run2, Form.Run3, Form.Run4, Form.Run5, Form.Run6}
             block.Checked = Blocks.Contains(block)
         Next
-        Form.TextBox1.Text = "AB"
-        Form.TextBox2.Text = "12/15/2026"
+        Form.Initials_Box.Text = "AB"
+        Form.Date_Box.Text = "12/15/2026"
         Form.Go_Stop.PerformClick()
     End Sub
 
     ''' <summary>Presses Space on each of the given rows, in order, ticking on to each.</summary>
     Public Sub RespondAt(ByVal ParamArray Rows() As Integer)
         For Each row In Rows
-            Tick(row - ICT.Module1.Stimuli_Index)
+            Tick(row - ICT.TaskData.Stimuli_Index)
             Form.Space_Renamed.PerformClick()
         Next
     End Sub

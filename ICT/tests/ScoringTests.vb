@@ -1,5 +1,5 @@
 Imports Xunit
-Imports ICT.Module1
+Imports ICT.TaskData
 
 Public Class ScoringTests
 

@@ -1,5 +1,5 @@
 Imports Xunit
-Imports ICT.Module1
+Imports ICT.TaskData
 
 Public Class WindowTests
 
@@ -28,14 +28,14 @@ Public Class WindowTests
     <Fact>
     Public Sub GoWithAnEmptyFieldShowsAnErrorAndStartsNothing()
         Using d As New Driver()
-            d.Form.TextBox2.Text = "12/15/2026"
+            d.Form.Date_Box.Text = "12/15/2026"
             d.Form.Go_Stop.PerformClick()
-            Assert.Equal("12152026", d.Form.TextBox2.Text)
+            Assert.Equal("12152026", d.Form.Date_Box.Text)
 
-            d.Form.TextBox1.Text = "AB"
-            d.Form.TextBox2.Text = "-/ -"
+            d.Form.Initials_Box.Text = "AB"
+            d.Form.Date_Box.Text = "-/ -"
             d.Form.Go_Stop.PerformClick()
-            Assert.Equal("", d.Form.TextBox2.Text)
+            Assert.Equal("", d.Form.Date_Box.Text)
 
             Assert.Equal({"Error.  Enter Subject Initials and Date.", "Error.  Enter Subject Initials and Date."}, d.Said)
             Assert.Equal("Go", d.Form.Go_Stop.Text)
@@ -186,8 +186,8 @@ Public Class WindowTests
         AddHandler answer.Tick, Sub()
                                     If Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Text = "Save As") Then Return
                                     answer.Stop()
-                                    CType(GetType(FileDialog).GetField("fileNameComboBox", fields).GetValue(d.Form.CommonDialog1Save), ComboBox).Text = Name
-                                    CType(GetType(FileDialog).GetField(If(Name Is Nothing, "cancelButton", "openSaveButton"), fields).GetValue(d.Form.CommonDialog1Save), Button).PerformClick()
+                                    CType(GetType(FileDialog).GetField("fileNameComboBox", fields).GetValue(d.Form.Save_Dialog), ComboBox).Text = Name
+                                    CType(GetType(FileDialog).GetField(If(Name Is Nothing, "cancelButton", "openSaveButton"), fields).GetValue(d.Form.Save_Dialog), Button).PerformClick()
                                 End Sub
         answer.Start()
         d.Form.Save.PerformClick()
@@ -197,7 +197,7 @@ Public Class WindowTests
     <Fact>
     Public Sub LicenseInfoShowsTheLicence()
         Using d As New Driver()
-            d.Form.Button1.PerformClick()
+            d.Form.License_Info.PerformClick()
             Assert.StartsWith("This work is licensed under the Creative Commons Attribution-Noncommercial-No Derivative Works 3.0 United States License.", d.Said.Single())
         End Using
     End Sub

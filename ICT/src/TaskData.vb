@@ -1,4 +1,4 @@
-Module Module1
+Module TaskData
 
     ''' <summary>
     ''' Upper bounds are inclusive, so this holds 201 rows by 4 columns.
