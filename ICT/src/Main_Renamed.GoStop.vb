@@ -246,18 +246,18 @@ Partial Friend Class Main_Renamed
         'Save Responses and Stims
         Dim Stimuli_TotalIndex As Short
         Dim File_Name As String
-        Dim File_Exists As Integer
+        Dim File_Counter As Integer
 
         ' The date part contains digits only, because Go_Stop_Click stripped the other characters.
         File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & ".sav" 'Filename Code
-        File_Exists = 1 'Filename Counter
+        File_Counter = 1 'Filename Counter
 
         ' The first retry appends _1, then _2 and onward. The message names the file about to be
         ' tried.
         While My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name) 'Will not overwrite current file
-            MsgBox("Error.  File " & File_Name & " already exists.  " & "Trying " & Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Exists & ".sav")
-            File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Exists & ".sav" 'Increment Filename counter
-            File_Exists = File_Exists + 1
+            MsgBox("Error.  File " & File_Name & " already exists.  " & "Trying " & Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Counter & ".sav")
+            File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Counter & ".sav" 'Increment Filename counter
+            File_Counter = File_Counter + 1
         End While
 
         ' File number 1 is closed before the summary file reopens it under the same number.
@@ -334,12 +334,12 @@ Partial Friend Class Main_Renamed
 
         'Save Results
         File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & ".ret" 'Filename Code
-        File_Exists = 1 'Filename Counter
+        File_Counter = 1 'Filename Counter
 
         While My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name) 'Will not overwrite current file
-            MsgBox("Error.  File " & File_Name & " already exists.  " & "Trying " & Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Exists & ".ret")
-            File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Exists & ".ret" 'Increment Filename counter
-            File_Exists = File_Exists + 1
+            MsgBox("Error.  File " & File_Name & " already exists.  " & "Trying " & Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Counter & ".ret")
+            File_Name = Initials_Box.Text & "_" & Date_Box.Text & "_" & Run_Name & "_" & File_Counter & ".ret" 'Increment Filename counter
+            File_Counter = File_Counter + 1
         End While
 
         FileOpen(1, My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name, OpenMode.Output) 'Create Save File

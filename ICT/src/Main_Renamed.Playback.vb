@@ -168,37 +168,37 @@ Partial Friend Class Main_Renamed
                 'Now run through all 6 files and combine
                 If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + filename1) = True Then
                     Filename_Name = filename1
-                    Output()
+                    Add_Results()
                 Else
                     MsgBox("WARNING:  File " + filename1 + " does not exist.  " + filename1 + " will not be included in the combined results.")
                 End If
                 If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + filename2) = True Then
                     Filename_Name = filename2
-                    Output()
+                    Add_Results()
                 Else
                     MsgBox("WARNING:  File " + filename2 + " does not exist.  " + filename2 + " will not be included in the combined results.")
                 End If
                 If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + filename3) = True Then
                     Filename_Name = filename3
-                    Output()
+                    Add_Results()
                 Else
                     MsgBox("WARNING:  File " + filename3 + " does not exist.  " + filename3 + " will not be included in the combined results.")
                 End If
                 If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + filename4) = True Then
                     Filename_Name = filename4
-                    Output()
+                    Add_Results()
                 Else
                     MsgBox("WARNING:  File " + filename4 + " does not exist.  " + filename4 + " will not be included in the combined results.")
                 End If
                 If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + filename5) = True Then
                     Filename_Name = filename5
-                    Output()
+                    Add_Results()
                 Else
                     MsgBox("WARNING:  File " + filename5 + " does not exist.  " + filename5 + " will not be included in the combined results.")
                 End If
                 If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + filename6) = True Then
                     Filename_Name = filename6
-                    Output()
+                    Add_Results()
                 Else
                     MsgBox("WARNING:  File " + filename6 + " does not exist.  " + filename6 + " will not be included in the combined results.")
                 End If
@@ -262,7 +262,7 @@ Partial Friend Class Main_Renamed
         End If
     End Sub
 
-    Private Sub Output()
+    Private Sub Add_Results()
 
         Dim sr As IO.StreamReader = New IO.StreamReader(My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + Filename_Name)
 
