@@ -262,13 +262,13 @@ Partial Friend Class Main_Renamed
 
         ' File number 1 is closed before the summary file reopens it under the same number.
         FileOpen(1, My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name, OpenMode.Output) 'Create Save File
-        PrintLine(1, "Subject: ", Initials_Box.Text, Chr(9), "Date: ", Date_Box.Text, Chr(9), Run_Name)
-        PrintLine(1, (""))
+        PrintLine(1, "Subject: ", Initials_Box.Text, vbTab, "Date: ", Date_Box.Text, vbTab, Run_Name)
+        PrintLine(1, "")
         ' The column order here fixes the meaning of Stimuli_Total: 0 is the stimulus text, 1 the
         ' target flag, 2 the lure flag and 3 the subject response.
-        PrintLine(1, "Stimulus", Chr(9), "Targets", Chr(9), "Lures", Chr(9), "Subject_Response")
+        PrintLine(1, "Stimulus", vbTab, "Targets", vbTab, "Lures", vbTab, "Subject_Response")
         For Stimuli_TotalIndex = 0 To UBound(Stimuli_Total)
-            PrintLine(1, Stimuli_Total(Stimuli_TotalIndex, 0), Chr(9), Stimuli_Total(Stimuli_TotalIndex, 1), Chr(9), Stimuli_Total(Stimuli_TotalIndex, 2), Chr(9), Stimuli_Total(Stimuli_TotalIndex, 3))
+            PrintLine(1, Stimuli_Total(Stimuli_TotalIndex, 0), vbTab, Stimuli_Total(Stimuli_TotalIndex, 1), vbTab, Stimuli_Total(Stimuli_TotalIndex, 2), vbTab, Stimuli_Total(Stimuli_TotalIndex, 3))
         Next Stimuli_TotalIndex
         FileClose(1)
         MsgBox("Results saved to " & File_Name)
@@ -343,23 +343,23 @@ Partial Friend Class Main_Renamed
         End While
 
         FileOpen(1, My.Computer.FileSystem.SpecialDirectories.Desktop & "\ICT\" & File_Name, OpenMode.Output) 'Create Save File
-        PrintLine(1, "Subject: ", Initials_Box.Text, Chr(9), "Date: ", Date_Box.Text, Chr(9), Run_Name)
-        PrintLine(1, (""))
-        PrintLine(1, "Total Number of Lures:", Chr(9), CStr(Legal_Lure_Count))
-        PrintLine(1, "Number of Incorrect Lure Responses:", Chr(9), CStr(Incorrect_Lure_Count))
+        PrintLine(1, "Subject: ", Initials_Box.Text, vbTab, "Date: ", Date_Box.Text, vbTab, Run_Name)
+        PrintLine(1, "")
+        PrintLine(1, "Total Number of Lures:", vbTab, CStr(Legal_Lure_Count))
+        PrintLine(1, "Number of Incorrect Lure Responses:", vbTab, CStr(Incorrect_Lure_Count))
         ' The Short counts divide as Double, so 3 of 8 prints 37.5. A run with no lures divides 0
         ' by 0 and writes NaN rather than failing.
-        PrintLine(1, "% Incorrect Lure Responses:", Chr(9), CStr(Math.Round((Incorrect_Lure_Count / Legal_Lure_Count) * 100, 2)))
-        PrintLine(1, "Number of Correct Lure Inhibitions:", Chr(9), CStr(Correct_Lure_Count))
-        PrintLine(1, "% Correct Lure Inhibitions:", Chr(9), CStr(Math.Round((Correct_Lure_Count / Legal_Lure_Count) * 100, 2)))
+        PrintLine(1, "% Incorrect Lure Responses:", vbTab, CStr(Math.Round((Incorrect_Lure_Count / Legal_Lure_Count) * 100, 2)))
+        PrintLine(1, "Number of Correct Lure Inhibitions:", vbTab, CStr(Correct_Lure_Count))
+        PrintLine(1, "% Correct Lure Inhibitions:", vbTab, CStr(Math.Round((Correct_Lure_Count / Legal_Lure_Count) * 100, 2)))
 
-        PrintLine(1, "Total Number of Targets:", Chr(9), CStr(Legal_Target_Count))
-        PrintLine(1, "Number of Correct Target Responses:", Chr(9), CStr(Correct_Target_Count))
+        PrintLine(1, "Total Number of Targets:", vbTab, CStr(Legal_Target_Count))
+        PrintLine(1, "Number of Correct Target Responses:", vbTab, CStr(Correct_Target_Count))
         ' A run with no targets writes NaN here, the same way lures do.
-        PrintLine(1, "% Correct Target Responses:", Chr(9), CStr(Math.Round((Correct_Target_Count / Legal_Target_Count) * 100, 2)))
-        PrintLine(1, "Number of Incorrect Target Misses:", Chr(9), CStr(Incorrect_Target_Count))
-        PrintLine(1, "% Incorrect Target Misses:", Chr(9), CStr(Math.Round((Incorrect_Target_Count / Legal_Target_Count) * 100, 2)))
-        PrintLine(1, "Total Number of Random Responses:", Chr(9), CStr(Random_Count))
+        PrintLine(1, "% Correct Target Responses:", vbTab, CStr(Math.Round((Correct_Target_Count / Legal_Target_Count) * 100, 2)))
+        PrintLine(1, "Number of Incorrect Target Misses:", vbTab, CStr(Incorrect_Target_Count))
+        PrintLine(1, "% Incorrect Target Misses:", vbTab, CStr(Math.Round((Incorrect_Target_Count / Legal_Target_Count) * 100, 2)))
+        PrintLine(1, "Total Number of Random Responses:", vbTab, CStr(Random_Count))
 
         FileClose(1)
         ' Kept for the Results window, which shows this run's summary.

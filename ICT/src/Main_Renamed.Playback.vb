@@ -25,7 +25,7 @@ Partial Friend Class Main_Renamed
         If Save_Dialog.FileName <> "" Then
             ' Output mode replaces any existing file of that name.
             FileOpen(1, Save_Dialog.FileName, OpenMode.Output)
-            PrintLine(1, "Subject: ", Initials_Box.Text, Chr(9), "Date: ", Date_Box.Text)
+            PrintLine(1, "Subject: ", Initials_Box.Text, vbTab, "Date: ", Date_Box.Text)
             PrintLine(1, "")
             PrintLine(1, "Stimulus", vbTab, "Targets", vbTab, "Lures", vbTab, "Subject_Response")
             ' Columns 0 to 3 are written in the order of the header: stimulus, targets, lures,
@@ -220,7 +220,7 @@ Partial Friend Class Main_Renamed
                 ' either one opens it again. The ICT folder must already exist for this open to
                 ' succeed.
                 FileOpen(1, My.Computer.FileSystem.SpecialDirectories.Desktop + "\ICT\" + comb_name, OpenMode.Output)
-                PrintLine(1, "Subject: ", Initials_Box.Text, Chr(9), "Date: ", Date_Box.Text, Chr(9), "Combined Results")
+                PrintLine(1, "Subject: ", Initials_Box.Text, vbTab, "Date: ", Date_Box.Text, vbTab, "Combined Results")
                 PrintLine(1, "")
                 PrintLine(1, "Total Number of Lures:", vbTab, CStr(total_lures))
                 PrintLine(1, "Number of Incorrect Lure Responses:", vbTab, CStr(total_lure_responses))

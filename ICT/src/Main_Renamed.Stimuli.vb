@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports Microsoft.VisualBasic.Compatibility
 Partial Friend Class Main_Renamed
 	Inherits System.Windows.Forms.Form
 	
