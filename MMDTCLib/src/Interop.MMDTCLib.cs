@@ -6,9 +6,9 @@ using System.Reflection;
 using System.Threading;
 
 namespace MMDTCLib {
-    [ClassInterface((short)0)]
+    [ClassInterface(ClassInterfaceType.None)]
     [DefaultMember("Create")]
-    [TypeLibType((short)2)]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     [Guid("27F94302-1CB6-11D1-9A1C-006097C9B344")]
     [ComImport]
     public class HostTridentClass : IHostTrident, HostTrident
@@ -40,7 +40,7 @@ namespace MMDTCLib {
     }
 
     [DefaultMember("Create")]
-    [TypeLibType((short)4304)]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [Guid("27F94301-1CB6-11D1-9A1C-006097C9B344")]
     [ComImport]
     public interface IHostTrident
@@ -78,7 +78,7 @@ namespace MMDTCLib {
     {
     }
 
-    [InterfaceType((short)1)]
+    [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     [Guid("138520D0-4EF0-11D1-8C44-00A0C959BC0A")]
     [ComImport]
     public interface ISeqSet
@@ -132,9 +132,9 @@ namespace MMDTCLib {
     }
 
     [Guid("4CBBC677-507F-11D0-B98B-259A932B5211")]
-    [InterfaceType((short)2)]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [ComImport]
-    [TypeLibType((short)4096)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface _TransEvents
     {
         [DispId(1)]
@@ -146,7 +146,7 @@ namespace MMDTCLib {
     public delegate void _TransEvents_ClickInEventHandler([In] int x, [In] int y);
 
     [ComEventInterface(typeof(_TransEvents), typeof(_TransEvents_EventProvider))]
-    [TypeLibType((short)16)]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public interface _TransEvents_Event
     {
@@ -155,7 +155,7 @@ namespace MMDTCLib {
     }
 
     [TypeLibType(TypeLibTypeFlags.FHidden)]
-    [ClassInterface((short)0)]
+    [ClassInterface(ClassInterfaceType.None)]
     public sealed class _TransEvents_SinkHelper : _TransEvents
     {
         /// <summary>
@@ -170,12 +170,7 @@ namespace MMDTCLib {
         public void ClickIn(int x, int y)
         {
             if (m_ClickInDelegate != null)
-            {
                 m_ClickInDelegate(x, y);
-                return;
-            }
-            else
-                return;
         }
 
         internal _TransEvents_SinkHelper()
@@ -185,7 +180,7 @@ namespace MMDTCLib {
         }
     }
 
-    internal sealed partial class _TransEvents_EventProvider : _TransEvents_Event, IDisposable
+    internal sealed class _TransEvents_EventProvider : _TransEvents_Event, IDisposable
     {
         private IConnectionPointContainer m_ConnectionPointContainer;
         private System.Collections.ArrayList m_aEventSinkHelpers;
@@ -198,27 +193,27 @@ namespace MMDTCLib {
             // point is looked up; it must match the source interface the component exposes.
             Guid riid = new Guid(new byte[16]
             {
-        (byte) 119,
-        (byte) 198,
-        (byte) 187,
-        (byte) 76,
-        (byte) 127,
-        (byte) 80,
-        (byte) 208,
-        (byte) 17,
-        (byte) 185,
-        (byte) 139,
-        (byte) 37,
-        (byte) 154,
-        (byte) 147,
-        (byte) 43,
-        (byte) 82,
-        (byte) 17
+        119,
+        198,
+        187,
+        76,
+        127,
+        80,
+        208,
+        17,
+        185,
+        139,
+        37,
+        154,
+        147,
+        43,
+        82,
+        17
             });
             // Runs lazily on the first subscription, so no connection point is requested until a
             // handler is added.
             m_ConnectionPointContainer.FindConnectionPoint(ref riid, out connectionPoint);
-            m_ConnectionPoint = (IConnectionPoint)connectionPoint;
+            m_ConnectionPoint = connectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 
@@ -226,7 +221,7 @@ namespace MMDTCLib {
         {
             // All add and remove calls lock on this provider, so the sink list and connection
             // point change together.
-            Monitor.Enter((object)this);
+            Monitor.Enter(this);
             try
             {
                 if (m_ConnectionPoint == null)
@@ -244,7 +239,7 @@ namespace MMDTCLib {
             }
             finally
             {
-                Monitor.Exit((object)this);
+                Monitor.Exit(this);
             }
         }
 
@@ -254,7 +249,7 @@ namespace MMDTCLib {
         /// </summary>
         public void remove_ClickIn(_TransEvents_ClickInEventHandler handler)
         {
-            Monitor.Enter((object)this);
+            Monitor.Enter(this);
             try
             {
                 // No subscription has been made yet, or the last one was removed, so there is
@@ -268,7 +263,7 @@ namespace MMDTCLib {
                 while (true)
                 {
                     _TransEvents_SinkHelper eventSinkHelper = (_TransEvents_SinkHelper)m_aEventSinkHelpers[index];
-                    if (eventSinkHelper.m_ClickInDelegate != null && eventSinkHelper.m_ClickInDelegate.Equals((object)handler))
+                    if (eventSinkHelper.m_ClickInDelegate != null && eventSinkHelper.m_ClickInDelegate.Equals(handler))
                     {
                         // The sink leaves the list before Unadvise; if Unadvise throws, the sink
                         // is already gone from the list.
@@ -279,13 +274,11 @@ namespace MMDTCLib {
                         // so a later add calls Init again.
                         if (count <= 1)
                         {
-                            Marshal.ReleaseComObject((object)m_ConnectionPoint);
-                            m_ConnectionPoint = (IConnectionPoint)null;
-                            m_aEventSinkHelpers = (System.Collections.ArrayList)null;
-                            break;
+                            Marshal.ReleaseComObject(m_ConnectionPoint);
+                            m_ConnectionPoint = null;
+                            m_aEventSinkHelpers = null;
                         }
-                        else
-                            break;
+                        break;
                     }
                     else
                     {
@@ -298,7 +291,7 @@ namespace MMDTCLib {
             }
             finally
             {
-                Monitor.Exit((object)this);
+                Monitor.Exit(this);
             }
         }
 
@@ -333,23 +326,23 @@ namespace MMDTCLib {
         /// </summary>
         private void ReleaseConnections()
         {
-            Monitor.Enter((object)this);
+            Monitor.Enter(this);
             try
             {
                 if (m_ConnectionPoint == null)
                     return;
                 foreach (_TransEvents_SinkHelper eventSinkHelper in m_aEventSinkHelpers)
                     m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
-                Marshal.ReleaseComObject((object)m_ConnectionPoint);
+                Marshal.ReleaseComObject(m_ConnectionPoint);
             }
             catch (Exception)
             {
             }
             finally
             {
-                m_ConnectionPoint = (IConnectionPoint)null;
-                m_aEventSinkHelpers = (System.Collections.ArrayList)null;
-                Monitor.Exit((object)this);
+                m_ConnectionPoint = null;
+                m_aEventSinkHelpers = null;
+                Monitor.Exit(this);
             }
         }
     }
